@@ -64,7 +64,7 @@ Partial Public Class Form1
                 ' is shown until a file is chosen.
                 tj = 1
                 BindingContext(DataSet11, "tybj").AddNew()
-                PictureBox1.Image = Image.FromFile(System.Windows.Forms.Application.StartupPath + "\cptp\wu.jpg")
+                PictureBox1.Image = Image.FromFile(System.Windows.Forms.Application.StartupPath + "/cptp/wu.jpg")
             Case 1 '修改资料
                 xg = 1
             Case 2 '删除资料
@@ -97,7 +97,7 @@ Partial Public Class Form1
 
                         Dim str As String
                         '此路径不能合成文件，所以要把文件名中的非法字符删除
-                        str = System.Windows.Forms.Application.StartupPath & "\cptp\" + AllDelStr(AllDelStr(AllDelStr(CStr(Date.Now), "-"), ":"), " ") + ".jpg"
+                        str = System.Windows.Forms.Application.StartupPath & "/cptp/" + AllDelStr(AllDelStr(AllDelStr(AllDelStr(CStr(Date.Now), "-"), ":"), " "), "/") + ".jpg"
 
                         VB.FileSystem.FileCopy(OpenFileDialog1.FileName, str)
 
@@ -117,7 +117,7 @@ Partial Public Class Form1
 
                             Dim str As String
                             '此路径不能合成文件，所以要把文件名中的非法字符删除
-                            str = System.Windows.Forms.Application.StartupPath + "\cptp\" + AllDelStr(AllDelStr(AllDelStr(CStr(Date.Now), "-"), ":"), " ") & ".jpg"
+                            str = System.Windows.Forms.Application.StartupPath + "/cptp/" + AllDelStr(AllDelStr(AllDelStr(AllDelStr(CStr(Date.Now), "-"), ":"), " "), "/") & ".jpg"
 
                             VB.FileSystem.FileCopy(OpenFileDialog1.FileName, str)
 
@@ -365,7 +365,7 @@ L0:
             g.DrawString(rootnode.ChildNodes(5).Attributes(0).Value & "：" & rootnode.ChildNodes(5).Attributes(1).Value & " " & rootnode.ChildNodes(6).Attributes(0).Value & "：" & rootnode.ChildNodes(6).Attributes(1).Value & " " & rootnode.ChildNodes(7).Attributes(0).Value & "：" & rootnode.ChildNodes(7).Attributes(1).Value, Label1.Font, Brushes.Black, 60, 500, New StringFormat)
             ' sjjs holds the node text by now, because the loop body always runs at least once.
             ' The image file is therefore named after the checked node.
-            bmap.Save(Application.StartupPath & "\yj\" & sjjs & ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+            bmap.Save(Application.StartupPath & "/yj/" & sjjs & ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
         End If
     End Sub
 
