@@ -2,16 +2,16 @@ Imports System.Data.OleDb
 Imports System.Xml
 
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
+    Inherits Form
 
-    Friend WithEvents MainMenu1 As System.Windows.Forms.MainMenu
-    Friend WithEvents MenuItem26 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem35 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem37 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem38 As System.Windows.Forms.MenuItem
-    Friend WithEvents MenuItem40 As System.Windows.Forms.MenuItem
-    Friend WithEvents OleDbSelectCommand1 As System.Data.OleDb.OleDbCommand
-    Friend WithEvents OleDbInsertCommand1 As System.Data.OleDb.OleDbCommand
+    Friend WithEvents MainMenu1 As MainMenu
+    Friend WithEvents MenuItem26 As MenuItem
+    Friend WithEvents MenuItem35 As MenuItem
+    Friend WithEvents MenuItem37 As MenuItem
+    Friend WithEvents MenuItem38 As MenuItem
+    Friend WithEvents MenuItem40 As MenuItem
+    Friend WithEvents OleDbSelectCommand1 As OleDbCommand
+    Friend WithEvents OleDbInsertCommand1 As OleDbCommand
 
     Public Shared ReadOnly Property DefInstance As Form1
         Get
@@ -30,15 +30,15 @@ Partial Public Class Form1
     End Sub
 
     Private Sub InitializeComponent()
-        DataSet11 = New 通用商品报价系统.DataSet1
-        OleDbConnection1 = New System.Data.OleDb.OleDbConnection
-        OleDbSelectCommand1 = New System.Data.OleDb.OleDbCommand
-        OleDbInsertCommand1 = New System.Data.OleDb.OleDbCommand
-        OleDbUpdateCommand1 = New System.Data.OleDb.OleDbCommand
-        OleDbDeleteCommand1 = New System.Data.OleDb.OleDbCommand
-        OleDbDataAdapter1 = New System.Data.OleDb.OleDbDataAdapter
-        OpenFileDialog1 = New System.Windows.Forms.OpenFileDialog
-        SaveFileDialog1 = New System.Windows.Forms.SaveFileDialog
+        DataSet11 = New DataSet1
+        OleDbConnection1 = New OleDbConnection
+        OleDbSelectCommand1 = New OleDbCommand
+        OleDbInsertCommand1 = New OleDbCommand
+        OleDbUpdateCommand1 = New OleDbCommand
+        OleDbDeleteCommand1 = New OleDbCommand
+        OleDbDataAdapter1 = New OleDbDataAdapter
+        OpenFileDialog1 = New OpenFileDialog
+        SaveFileDialog1 = New SaveFileDialog
         MenuItem40 = New MenuItem("修改资料")
         MenuItem35 = New MenuItem("打印资料")
         MenuItem37 = New MenuItem("浏览资料")
@@ -48,11 +48,11 @@ Partial Public Class Form1
         MenuItem42 = New MenuItem("帮助主题")
         MenuItem45 = New MenuItem("关于")
         MenuItem44 = New MenuItem("帮助", {MenuItem42, MenuItem45})
-        MainMenu1 = New System.Windows.Forms.MainMenu({MenuItem43, MenuItem44})
-        ToolBar1 = New System.Windows.Forms.ToolBar
-        TreeView2 = New System.Windows.Forms.TreeView
-        Label20 = New System.Windows.Forms.Label
-        PictureBox1 = New System.Windows.Forms.PictureBox
+        MainMenu1 = New MainMenu({MenuItem43, MenuItem44})
+        ToolBar1 = New ToolBar
+        TreeView2 = New TreeView
+        Label20 = New Label
+        PictureBox1 = New PictureBox
         Label1 = New Label : Label2 = New Label : Label3 = New Label : Label4 = New Label : Label5 = New Label
         Label6 = New Label : Label7 = New Label : Label8 = New Label : Label9 = New Label : Label10 = New Label
         Label11 = New Label : Label12 = New Label : Label31 = New Label
@@ -63,7 +63,7 @@ Partial Public Class Form1
         '
         'OleDbConnection1, OleDbDataAdapter1: ? parameters bound by SourceColumn, keyed on ID
         '
-        OleDbConnection1.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & System.Windows.Forms.Application.StartupPath & "/tybj.MDB"
+        OleDbConnection1.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "/tybj.MDB"
         Dim columns As New List(Of String)
         For Each column As DataColumn In DataSet11.Tables("tybj").Columns
             columns.Add(column.ColumnName)
@@ -98,7 +98,7 @@ Partial Public Class Form1
         'Label20
         '
         Label20.Text = "通用商品报价系统"
-        Label20.Font = New System.Drawing.Font("SimSun", 18.0!, System.Drawing.FontStyle.Bold)
+        Label20.Font = New Font("SimSun", 18.0!, FontStyle.Bold)
         Label20.TextAlign = ContentAlignment.MiddleCenter
         Label20.SetBounds(190, 40, 590, 36)
         '
@@ -124,13 +124,13 @@ Partial Public Class Form1
         'Form1
         '
         Controls.AddRange({TreeView2, Label20, PictureBox1, ToolBar1})
-        ClientSize = New System.Drawing.Size(790, 500)
+        ClientSize = New Size(790, 500)
         Menu = MainMenu1
         Text = "通用商品报价系统"
     End Sub
 
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        strPathConfig = System.Windows.Forms.Application.StartupPath & "/config.xml"
+        strPathConfig = Application.StartupPath & "/config.xml"
         doc = New XmlDocument
         FillData()
     End Sub
@@ -156,7 +156,7 @@ Partial Public Class Form1
         If TextBox33.Text <> "" AndAlso System.IO.File.Exists(TextBox33.Text) Then
             PictureBox1.Image = Image.FromFile(TextBox33.Text)
         Else
-            PictureBox1.Image = Image.FromFile(System.Windows.Forms.Application.StartupPath & "/cptp/wu.jpg")
+            PictureBox1.Image = Image.FromFile(Application.StartupPath & "/cptp/wu.jpg")
         End If
     End Sub
 
