@@ -56,12 +56,16 @@ Public Class Form1Tests
     Sub DeleteRemovesTheRowAndItsPicture()
         Dim main = Start("螺丝刀", "扳手")
         Dim picture = Here & "/cptp/old.jpg"
-        File.Copy(Here & "/cptp/wu.jpg", picture, True)
+        Using small As New Drawing.Bitmap(40, 30)
+            small.Save(picture)
+        End Using
         Sql("UPDATE tybj SET 图片 = ? WHERE 商品名称 = '螺丝刀'", picture)
         main.FillData()
+        Assert.Equal(40, main.PictureBox1.Image.Width)
         Click(2, "")
         Assert.Equal({"您确定要删除当前的资料吗？"}, Said)
         Assert.False(File.Exists(picture))
+        Assert.Equal(200, main.PictureBox1.Image.Width)
         main.FillData()
         Assert.Equal({"扳手"}, Tree(main))
     End Sub
