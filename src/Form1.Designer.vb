@@ -61,7 +61,8 @@ Partial Public Class Form1
         TextBox9 = New TextBox : TextBox10 = New TextBox : TextBox11 = New TextBox : TextBox12 = New TextBox
         TextBox33 = New TextBox
         '
-        'OleDbConnection1, OleDbDataAdapter1: ? parameters bound by SourceColumn, keyed on ID
+        'OleDbConnection1, OleDbDataAdapter1: ? parameters bound by SourceColumn, keyed on ID. The
+        'insert sends the row's own ID, so a row added can be modified and deleted in the same run.
         '
         OleDbConnection1.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Application.StartupPath & "/tybj.MDB"
         Dim columns As New List(Of String)
@@ -102,7 +103,8 @@ Partial Public Class Form1
         Label20.TextAlign = ContentAlignment.MiddleCenter
         Label20.SetBounds(190, 40, 590, 36)
         '
-        'Label1..Label12, Label31 and TextBox1..TextBox12, TextBox33: one row for each field of tybj
+        'Label1..Label12, Label31 and TextBox1..TextBox12, TextBox33: one row for each field of tybj.
+        'Each edit goes to the row at once: Mono's EndCurrentEdit does not read the text boxes.
         '
         Dim labels() As Label = {Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Label11, Label12, Label31}
         Dim textBoxes() As TextBox = {TextBox1, TextBox2, TextBox3, TextBox4, TextBox5, TextBox6, TextBox7, TextBox8, TextBox9, TextBox10, TextBox11, TextBox12, TextBox33}
