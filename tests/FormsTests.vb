@@ -1,3 +1,4 @@
+Imports System.Linq
 Public Class FormsTests
     <Fact>
     Sub QueryShowsTheFirstProductHoldingTheTextOrSaysNoneDoes()
@@ -40,5 +41,52 @@ Public Class FormsTests
         Assert.Equal({"资料还原", "资料还原成功！"}, Said)
         Assert.Equal("扳手", main.TreeView2.Nodes(0).Text)
         Assert.Equal("扳手", Sql("SELECT 商品名称 FROM tybj").Rows(0)(0))
+    End Sub
+End Class
+
+Public Class PrintTests
+    <Fact>
+    Sub OffsetsAreKeptAndShownAgain()
+        Dim left = CStr(Now.Second + 10)
+        Start("扳手")
+        Click(6)
+        Form4.DefInstance.TextBox1.Text = left
+        Form4.DefInstance.TextBox2.Text = "30"
+        Click(Form4.DefInstance.Button1, "")
+        Assert.Equal({"设置已保存！"}, Said)
+        Form4.DefInstance.Close()
+        Click(6)
+        Assert.Equal(left, Form4.DefInstance.TextBox1.Text)
+        Assert.Equal("30", Form4.DefInstance.TextBox2.Text)
+    End Sub
+
+    <Fact>
+    Sub PreviewAndPrintPutEachSheetOnAPageMovedByTheOffsets()
+        Dim main = Start("螺丝刀", "扳手")
+        main.TreeView2.Nodes(0).Checked = True
+        main.TreeView2.Nodes(1).Checked = True
+        SaveSetting("通用商品报价系统", "套打", "左边距", "40")
+        SaveSetting("通用商品报价系统", "套打", "上边距", "20")
+        Click(5)
+        Dim form = Form7.DefInstance
+        Assert.Equal(2, form.ListBox1.Items.Count)
+        Click(form.Button1, "")
+        Assert.Equal(1, Said.Count)
+        Assert.Equal(2, form.page)
+        Dim printer = form.PrintDocument1.PrintController, preview As New Drawing.Printing.PreviewPrintController
+        form.PrintDocument1.PrintController = preview
+        Click(form.Button2)
+        form.PrintDocument1.PrintController = printer
+        Dim page = CType(preview.GetPreviewPageInfo()(1).Image, Drawing.Bitmap)
+        Assert.Equal(-1, page.GetPixel(39, 19).ToArgb)
+        Assert.NotEqual(-1, page.GetPixel(41, 21).ToArgb)
+        Dim folder = Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile) & "/PDF")
+        Dim before = folder.GetFiles().Length
+        Click(form.Button2)
+        For wait = 1 To 100
+            Threading.Thread.Sleep(100)
+            If folder.GetFiles().Length > before AndAlso File.ReadAllText(folder.GetFiles().OrderBy(Function(f) f.LastWriteTime).Last.FullName).Contains("/Count 2") Then Return
+        Next
+        Assert.Fail("No PDF of two pages came out.")
     End Sub
 End Class

@@ -4,7 +4,7 @@ Imports Mono.Data.Sqlite
 ''' <summary>
 ''' The tests' hand on the program: a fresh tybj.MDB, clicks on Form1, and the answers to the
 ''' dialogs that a click opens: a Timer types each answer given (a file name, or "" for none) into
-''' the next dialog and clicks its accept button.
+''' the next dialog and clicks its accept button, or closes a dialog that has none.
 ''' </summary>
 Module Ui
     Public ReadOnly Here As String = Application.StartupPath
@@ -65,7 +65,7 @@ Module Ui
                 If left.Count > 0 Then
                     Dim typed = left.Dequeue()
                     If typed <> "" Then dialog.ActiveControl.Text = typed
-                    CType(dialog.AcceptButton, Button).PerformClick()
+                    If dialog.AcceptButton Is Nothing Then dialog.Close() Else dialog.AcceptButton.PerformClick()
                 End If
             End Sub
         timer.Start()
