@@ -90,3 +90,37 @@ Public Class PrintTests
         Assert.Fail("No PDF of two pages came out.")
     End Sub
 End Class
+
+Public Class SettingsAndHelpTests
+    <Fact>
+    Sub ContactsAreShownAndSavedForTheNextSheet()
+        Dim main = Start("扳手")
+        main.MenuItem26.PerformClick()
+        Dim name = "五金" & Now.Ticks
+        Form13.DefInstance.TextBoxes(0).Text = name
+        Click(Form13.DefInstance.Button1, "")
+        Assert.Equal({"联系方式已保存！"}, Said)
+        Form13.DefInstance.Close()
+        main.MenuItem26.PerformClick()
+        Assert.Equal(8, Form13.DefInstance.TextBoxes.Count)
+        Assert.Equal(name, Form13.DefInstance.TextBoxes(0).Text)
+        main.rootnode = Nothing
+        main.TreeView2.Nodes(0).Checked = True
+        Assert.Equal(name, main.rootnode.ChildNodes(0).Attributes(1).Value)
+    End Sub
+
+    <Fact>
+    Sub AboutShowsTheNameAndVersion()
+        Start().MenuItem45.PerformClick()
+        Assert.Equal("通用商品报价系统" & vbCrLf & "版本 1.0.0.0", Form17.DefInstance.Controls(0).Text)
+    End Sub
+
+    <Fact>
+    Sub HelpRunsTheViewerOnTheHelpFile()
+        Dim start As New ProcessStartInfo("mono", """" & Here & "/tests.exe"" help") With {.UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = Here}
+        start.EnvironmentVariables("PATH") = Here & "/../../../../stubs:" & start.EnvironmentVariables("PATH")
+        Using child = Process.Start(start)
+            Assert.Equal("hh.exe: help.chm is there", child.StandardOutput.ReadToEnd().Trim())
+        End Using
+    End Sub
+End Class
