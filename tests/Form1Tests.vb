@@ -55,12 +55,7 @@ Public Class Form1Tests
     <Fact>
     Sub DeleteRemovesTheRowAndItsPicture()
         Dim main = Start("螺丝刀", "扳手")
-        Dim picture = Here & "/cptp/old.jpg"
-        Using small As New Drawing.Bitmap(40, 30)
-            small.Save(picture)
-        End Using
-        Sql("UPDATE tybj SET 图片 = ? WHERE 商品名称 = '螺丝刀'", picture)
-        main.FillData()
+        Dim picture = Ui.Picture("螺丝刀")
         Assert.Equal(40, main.PictureBox1.Image.Width)
         Click(2, "")
         Assert.Equal({"您确定要删除当前的资料吗？"}, Said)

@@ -3,12 +3,7 @@ Public Class FormsTests
     <Fact>
     Sub QueryShowsTheFirstProductHoldingTheTextOrSaysNoneDoes()
         Dim main = Start("螺丝刀", "扳手")
-        Dim picture = Here & "/cptp/query.jpg"
-        Using small As New Drawing.Bitmap(40, 30)
-            small.Save(picture)
-        End Using
-        Sql("UPDATE tybj SET 图片 = ? WHERE 商品名称 = '扳手'", picture)
-        main.FillData()
+        Picture("扳手")
         Click(4)
         Dim query = Form2.DefInstance
         query.TextBox1.Text = "扳"

@@ -22,6 +22,17 @@ Module Ui
         Return Form1.DefInstance
     End Function
 
+    ''' <summary>Gives a product a picture 40 wide, and shows Form1 again.</summary>
+    Function Picture(name As String) As String
+        Dim saved = Here & "/cptp/" & name & ".jpg"
+        Using small As New Drawing.Bitmap(40, 30)
+            small.Save(saved)
+        End Using
+        Sql("UPDATE tybj SET 图片 = ? WHERE 商品名称 = ?", saved, name)
+        Form1.DefInstance.FillData()
+        Return saved
+    End Function
+
     Function Sql(text As String, ParamArray values() As Object) As DataTable
         Using connection As New SqliteConnection("Data Source=" & Here & "/tybj.MDB"), command As New SqliteCommand(text, connection)
             connection.Open()
