@@ -64,6 +64,7 @@ Partial Public Class Form1
                 ' is shown until a file is chosen.
                 tj = 1
                 BindingContext(DataSet11, "tybj").AddNew()
+                PictureBox1.Image.Dispose()
                 PictureBox1.Image = Image.FromFile(System.Windows.Forms.Application.StartupPath + "/cptp/wu.jpg")
             Case 1 '修改资料
                 xg = 1
@@ -109,6 +110,7 @@ Partial Public Class Form1
                     BindingContext(DataSet11, "tybj").EndCurrentEdit()
                     OleDbDataAdapter1.Update(DataSet11, "tybj")
                     OpenFileDialog1.Dispose()
+                    OpenFileDialog1.FileName = ""
                     MsgBox("数据成功更新")
                 Else
                     ' Updating is allowed only after Add or Modify has set tj or xg.
@@ -127,6 +129,7 @@ Partial Public Class Form1
                         BindingContext(DataSet11, "tybj").EndCurrentEdit()
                         OleDbDataAdapter1.Update(DataSet11, "tybj")
                         OpenFileDialog1.Dispose()
+                        OpenFileDialog1.FileName = ""
                         MsgBox("数据成功更新")
                     Else
                         MsgBox("只有添加、修改状态才能更新数据！")
@@ -153,6 +156,7 @@ Partial Public Class Form1
                         MsgBox("资料备份成功！")
                     End If
                 Catch s As Exception
+                    MsgBox("资料备份失败！")
                 End Try
             Case 8 '还原数据
                 Form14.DefInstance.Show()
@@ -366,6 +370,7 @@ L0:
             ' sjjs holds the node text by now, because the loop body always runs at least once.
             ' The image file is therefore named after the checked node.
             bmap.Save(Application.StartupPath & "/yj/" & sjjs & ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+            g.Dispose() : gji.Dispose() : f1.Dispose() : bmap3.Dispose() : bmap.Dispose()
         End If
     End Sub
 

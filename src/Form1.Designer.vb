@@ -152,14 +152,17 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Shows the current row's picture, or cptp/wu.jpg when it has none or the file is gone.
+    ''' Shows the current row's picture, or cptp/wu.jpg when it has none or the file is gone, and
+    ''' disposes the image it replaces.
     ''' </summary>
     Public Sub jth()
+        Dim shown = PictureBox1.Image
         If TextBox33.Text <> "" AndAlso System.IO.File.Exists(TextBox33.Text) Then
             PictureBox1.Image = Image.FromFile(TextBox33.Text)
         Else
             PictureBox1.Image = Image.FromFile(Application.StartupPath & "/cptp/wu.jpg")
         End If
+        shown?.Dispose()
     End Sub
 
     ''' <summary>
@@ -185,6 +188,11 @@ Partial Public Class Form1
     End Function
 
     Private Sub PictureBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox1.Click
-        If OpenFileDialog1.ShowDialog() = DialogResult.OK Then PictureBox1.Image = Image.FromFile(OpenFileDialog1.FileName)
+        If OpenFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
+        ' The image it replaces is disposed, so that it does not keep the row's picture file open
+        ' when 更新资料 deletes it.
+        Dim shown = PictureBox1.Image
+        PictureBox1.Image = Image.FromFile(OpenFileDialog1.FileName)
+        shown?.Dispose()
     End Sub
 End Class

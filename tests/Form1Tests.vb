@@ -34,6 +34,7 @@ Public Class Form1Tests
         main.TextBox9.Text = "3"
         Click(3, "")
         Assert.Equal("3", Sql("SELECT 数量 FROM tybj WHERE 商品名称 = '锤子'").Rows(0)(0))
+        Assert.True(File.Exists(saved))
         Click(2, "")
         Assert.Equal(0, Sql("SELECT * FROM tybj WHERE 商品名称 = '锤子'").Rows.Count)
         Assert.False(File.Exists(saved))
