@@ -230,7 +230,7 @@ L0:
         DefInstance.BindingContext(DefInstance.DataSet11, "tybj").Position = 0
         For myCount = 0 To DefInstance.BindingContext(DefInstance.DataSet11, "tybj").Count
             sjjs = ljjs
-            If CDbl(CStr(String.Compare(sjjs, DefInstance.TextBox2.Text, True))) = 0 Then
+            If String.Compare(sjjs, DefInstance.TextBox2.Text, True) = 0 Then
                 DefInstance.jth()
                 Exit For
             End If
@@ -271,9 +271,9 @@ L0:
             ' fields and picture.
             DefInstance.BindingContext(DefInstance.DataSet11, "tybj").Position = 0
             For myCount = 0 To DefInstance.BindingContext(DefInstance.DataSet11, "tybj").Count
-                sjjs = CStr(e.Node.Text)
+                sjjs = e.Node.Text
 
-                If CDbl(CStr(String.Compare(sjjs, DefInstance.TextBox2.Text, True))) = 0 Then
+                If String.Compare(sjjs, DefInstance.TextBox2.Text, True) = 0 Then
                     DefInstance.jth()
                     Exit For
                 End If
@@ -302,7 +302,7 @@ L0:
             doc.Load(strPathConfig)
             rootnode = doc.DocumentElement
             ' intNum is the index of the last child of the settings root.
-            intNum = CType(rootnode.ChildNodes.Count - 1, Short)
+            intNum = rootnode.ChildNodes.Count - 1
             ' Shrinks the picture in 20-pixel steps of height and recomputes the width from the
             ' original aspect ratio until the width is 250 or less. For an 800x600 picture the
             ' ratio is 1.333, so the loop stops at height 180 and width 240. A picture already 250
@@ -312,8 +312,6 @@ L0:
                 intWidth = intHeight * (PictureBox1.Image.Width / PictureBox1.Image.Height)
             Loop
             bmap3 = New Bitmap(PictureBox1.Image, intWidth, intHeight)
-            Dim bmap4
-            bmap4 = bmap3
             g.DrawLine(gji, 50, 40, 750, 40)
             g.DrawLine(gji, 50, 40, 50, 430)
             g.DrawString(rootnode.ChildNodes(0).Attributes(1).Value & "报价单", Label20.Font, Brushes.Black, 250, 50, New StringFormat)
@@ -326,7 +324,7 @@ L0:
             g.DrawLine(gji, 350, 120, 350, 390)
             ' The picture's left edge is at 400, so the 250 width limit keeps it inside the right
             ' border at 750.
-            g.DrawImage(bmap4, 400, 130)
+            g.DrawImage(bmap3, 400, 130)
             g.DrawLine(gji, 750, 40, 750, 430)
             g.DrawLine(gji, 50, 150, 350, 150)
             g.DrawString(Label2.Text, Label1.Font, Brushes.Black, 65, 160, New StringFormat)

@@ -22,7 +22,7 @@ Public Class Form13
         With Form1.DefInstance
             .doc.Load(.strPathConfig)
             .rootnode = .doc.DocumentElement
-            .intNum = CType(.rootnode.ChildNodes.Count - 1, Short)
+            .intNum = .rootnode.ChildNodes.Count - 1
             For i As Integer = 0 To .intNum
                 Dim item = .rootnode.ChildNodes(i)
                 Controls.Add(New Label With {.Text = item.Attributes(0).Value, .Location = New Point(10, 13 + 30 * i), .Width = 70})
